@@ -59,6 +59,7 @@ Public Class Worker
                 selectedPackage = Package.E10
         End Select
         realRequest.Covers = GetCovers(request, selectedPackage, request.OwnDamageExemption)
+        CType(sender, BackgroundWorker).ReportProgress(0, realRequest)
         ' Blocks the background thread until the service answers, which keeps the COM client's
         ' thread free.
         Dim result = ServiceProxy.CalcAutoQuote(realRequest, request.Username, request.Password)
