@@ -103,10 +103,7 @@ Public Class WorkerTests
     Public Sub ThrowingHandlerIsLoggedNotRethrown()
         Dim folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", "local:" & folder)
-        Dim throwing As Action(Of Worker) = Sub(worker) AddHandler worker.WorkerCompleted, Sub(result As ComRaterResponse)
-                                                                                                 Throw New InvalidOperationException("host handler failed")
-                                                                                             End Sub
-        Assert.NotNull(Rate(NewRequest(), throwing))
+        Assert.NotNull(Rate(NewRequest(), Sub(worker) AddHandler worker.WorkerCompleted, Sub(result As ComRaterResponse) Throw New InvalidOperationException("host handler failed")))
         Environment.SetEnvironmentVariable("MONO_EVENTLOG_TYPE", Nothing)
 
         Dim logged = Directory.GetFiles(folder, "*", SearchOption.AllDirectories).Select(Function(f) File.ReadAllText(f))
