@@ -21,7 +21,11 @@ Module Program
         request.WindshieldAmount = 600
         request.RoadAssistance = True
         AddHandler worker.WorkerCompleted, Sub(result As ComRaterResponse)
-                                               Console.WriteLine("Premium: " & result.TotalPremium)
+                                               If result Is Nothing Then
+                                                   Console.WriteLine("The quote failed; the event log has the reason.")
+                                               Else
+                                                   Console.WriteLine("Premium: " & result.TotalPremium)
+                                               End If
                                                answered = True
                                            End Sub
         worker.Init(request)

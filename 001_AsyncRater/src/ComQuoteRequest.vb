@@ -129,23 +129,24 @@ Public Class ComQuoteRequest
         quoteRequest.QuoteInfo.PlateNumber = PlateNumber
 
         ' Duration
-        quoteRequest.QuoteInfo.StartDay = CShort(Date.Now.Day)
-        quoteRequest.QuoteInfo.StartMonth = CShort(Date.Now.Month)
-        quoteRequest.QuoteInfo.StartYear = CShort(Date.Now.Year)
+        Dim today = Date.Now
+        quoteRequest.QuoteInfo.StartDay = CShort(today.Day)
+        quoteRequest.QuoteInfo.StartMonth = CShort(today.Month)
+        quoteRequest.QuoteInfo.StartYear = CShort(today.Year)
         ' This tests the converted Short. Only 1 gives a one-year term; any other value, including
         ' 0, gives six months.
         If quoteRequest.QuoteInfo.RenewalType = 1 Then
             ' AddYears clamps leap days, so a start on 29 February expires on 28 February of the
             ' next year.
-            quoteRequest.QuoteInfo.ExpiryDay = CShort(Date.Now.AddYears(1).Day)
-            quoteRequest.QuoteInfo.ExpiryMonth = CShort(Date.Now.AddYears(1).Month)
-            quoteRequest.QuoteInfo.ExpiryYear = CShort(Date.Now.AddYears(1).Year)
+            quoteRequest.QuoteInfo.ExpiryDay = CShort(today.AddYears(1).Day)
+            quoteRequest.QuoteInfo.ExpiryMonth = CShort(today.AddYears(1).Month)
+            quoteRequest.QuoteInfo.ExpiryYear = CShort(today.AddYears(1).Year)
         Else
             ' AddMonths clamps to the last day of the month, so a start on 31 August expires on 28
             ' or 29 February.
-            quoteRequest.QuoteInfo.ExpiryDay = CShort(Date.Now.AddMonths(6).Day)
-            quoteRequest.QuoteInfo.ExpiryMonth = CShort(Date.Now.AddMonths(6).Month)
-            quoteRequest.QuoteInfo.ExpiryYear = CShort(Date.Now.AddMonths(6).Year)
+            quoteRequest.QuoteInfo.ExpiryDay = CShort(today.AddMonths(6).Day)
+            quoteRequest.QuoteInfo.ExpiryMonth = CShort(today.AddMonths(6).Month)
+            quoteRequest.QuoteInfo.ExpiryYear = CShort(today.AddMonths(6).Year)
         End If
 
         ' Client Type

@@ -16,8 +16,9 @@ Friend Class Logger
                 System.Diagnostics.EventLog.CreateEventSource(New System.Diagnostics.EventSourceCreationData(sourceName, logName))
             End If
 
-            Dim myLog As New System.Diagnostics.EventLog(logName, machineName, sourceName)
-            myLog.WriteEntry(eventMessage, type)
+            Using myLog As New System.Diagnostics.EventLog(logName, machineName, sourceName)
+                myLog.WriteEntry(eventMessage, type)
+            End Using
         Catch ex As Exception
         End Try
     End Sub

@@ -78,11 +78,13 @@ Public Class Worker
     End Sub
 
     Private Sub mBackgroundWorker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles mBackgroundWorker.RunWorkerCompleted
+        ' A quote that failed is logged and raised as WorkerCompleted(Nothing); otherwise
         ' WorkerCompleted is raised only for a non-null result. A handler's exception is logged
         ' and not rethrown.
-        If Not e.Result Is Nothing Then
+        If e.Error IsNot Nothing Then Logger.Write("DoWork exception. Ex=" & e.Error.ToString, EventLogEntryType.Error)
+        If e.Error IsNot Nothing OrElse Not e.Result Is Nothing Then
             Try
-                RaiseEvent WorkerCompleted(CType(e.Result, ComRaterResponse))
+                RaiseEvent WorkerCompleted(If(e.Error Is Nothing, CType(e.Result, ComRaterResponse), Nothing))
             Catch ex As Exception
                 Logger.Write("RunWorkerComplete event exception. Ex=" & ex.ToString, EventLogEntryType.Error)
             End Try

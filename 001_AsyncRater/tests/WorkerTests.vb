@@ -7,16 +7,14 @@ Imports StandIn = RenvarexRaterService.StandInService
 
 Public Class WorkerTests
 
-    Shared Sub New()
-        StandIn.Start(StandIn.DefaultAddress)
-    End Sub
+    Private Shared listener As Net.HttpListener = StandIn.Start(StandIn.DefaultAddress)
 
     ''' <summary>
     ''' Does what the COM host does: creates the worker, calls Init and pumps messages until
     ''' WorkerCompleted comes or the bound passes; a test's own handlers are added after the one that
     ''' waits. Returns the response, or Nothing.
     ''' </summary>
-    Private Shared Function Rate(request As ComQuoteRequest, Optional handle As Action(Of Worker) = Nothing, Optional seconds As Integer = 10) As ComRaterResponse
+    Private Shared Function Rate(request As ComQuoteRequest, Optional handle As Action(Of Worker) = Nothing) As ComRaterResponse
         Dim worker As New Worker
         Dim response As ComRaterResponse = Nothing
         Dim answered = False
@@ -28,7 +26,7 @@ Public Class WorkerTests
         StandIn.LastRequest = Nothing
         worker.Init(request)
         Dim watch = Stopwatch.StartNew()
-        Do Until answered OrElse watch.Elapsed.TotalSeconds > seconds
+        Do Until answered OrElse watch.Elapsed.TotalSeconds > 10
             Application.DoEvents()
             Threading.Thread.Sleep(10)
         Loop
@@ -91,12 +89,21 @@ Public Class WorkerTests
     End Sub
 
     <Fact>
-    Public Sub FieldOutOfRangeSendsNothingAndRaisesNoCompletion()
+    Public Sub FailedQuoteCompletesWithNothing()
+        Dim completions = 0
+        Dim count As Action(Of Worker) = Sub(worker) AddHandler worker.WorkerCompleted, Sub(result As ComRaterResponse) completions += 1
         Dim request = NewRequest()
         request.CarValue = 3000000000L
-
-        Assert.Null(Rate(request, seconds:=3))
+        Assert.Null(Rate(request, count))
         Assert.Null(StandIn.LastRequest)
+
+        listener.Stop()
+        Try
+            Assert.Null(Rate(NewRequest(), count))
+        Finally
+            listener = StandIn.Start(StandIn.DefaultAddress)
+        End Try
+        Assert.Equal(2, completions)
     End Sub
 
     <Fact>
