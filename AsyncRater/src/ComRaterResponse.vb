@@ -14,7 +14,7 @@ Public Class ComRaterResponse
     <ComVisible(False)> _
     Friend Shared Function FromResponse(response As RenvarexRaterService.QuoteResponse) As ComRaterResponse
         Dim result As New ComRaterResponse
-        result.TotalPremium = CDbl(response.TotalPremium)
+        result.TotalPremium = response.TotalPremium
         Return result
     End Function
 

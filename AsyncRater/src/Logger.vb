@@ -8,7 +8,6 @@ Friend Class Logger
         Try
             Dim sourceName As String = "syreZo AsyncRater"
             Dim logName As String = "Application"
-            Dim eventMessage As String = message
             Dim machineName As String = "."
 
             ' "." means the local machine.
@@ -17,7 +16,7 @@ Friend Class Logger
             End If
 
             Using myLog As New System.Diagnostics.EventLog(logName, machineName, sourceName)
-                myLog.WriteEntry(eventMessage, type)
+                myLog.WriteEntry(message, type)
             End Using
         Catch ex As Exception
         End Try
